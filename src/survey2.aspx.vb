@@ -340,12 +340,12 @@ Public Class mobile_Obsalia_user_survey2
         step1Presenter.GetPromotions(2, 1)
     End Sub
 
-    Protected Sub LoadVehicleMakeData(ByVal yearD As Integer)
+    Protected Sub LoadVehicleMakeData(ByVal yearID As Integer)
         Dim debugInfo As String = String.Empty
-        debugInfo = "yearD=" & yearD.ToString
+        debugInfo = "yearID=" & yearID.ToString
 
         AddTraceInfo(Me.GetType.Name, "LoadVehicleMakeData", debugInfo)
-        step1Presenter.GetVehicleMakes(-1, yearD)
+        step1Presenter.GetVehicleMakes(-1, yearID)
     End Sub
 
     Protected Sub LoadVehicleModelData(ByVal promotionID As Integer, ByVal makeID As Integer, ByVal yearID As Integer)
