@@ -466,7 +466,7 @@ Public Class mobile_Obsalia_user_survey2
 
     Protected Sub LoadValidatedData(ByVal dataReturn As Step1ValidationItems)
         ' Kept in view state so the result survives a postback.
-        Step1ValidationResult = dataReturn.Vaid
+        Step1ValidationResult = dataReturn.Valid
     End Sub
 
     Protected Sub DisplaySurveyConfigurables(ByVal configurables As List(Of BusinessObjects.SurveyQuestion))
