@@ -78,7 +78,7 @@ Public Class mobile_Obsalia_user_survey2
             ' A profile cart ID that isn't positive is stored as 0, the value the getter treats as
             ' empty.
             If Profile.CartID > 0 Then
-                Me.CartID = Integer.Parse(Profile.CartID)
+                Me.CartID = Profile.CartID
             Else
                 Me.CartID = 0
             End If
