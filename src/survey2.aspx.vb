@@ -364,7 +364,6 @@ Public Class mobile_Obsalia_user_survey2
         AddTraceInfo(Me.GetType().Name, "LoadSurveyData", debugInfo)
 
         step1Presenter.GetSurveyConfigurables(promotionID)
-        Dim questions As New List(Of BusinessObjects.SurveyQuestion)
 
         ' SavePageData makes the same capability test, so answers are read back from the same
         ' store they were written to: the "survey" cookie or the session.
